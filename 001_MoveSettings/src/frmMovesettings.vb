@@ -67,6 +67,7 @@ Public Class frmMovesettings
                             FoundError = True
                         End Try
                     Next
+                    regReader.Close()
                 Next
 
                 Me.Hide()

@@ -50,12 +50,15 @@ Public Class functions
     End Function
 
     Public Function GetRegValue(ByVal Path As String, ByVal valueName As String) As String
-        regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path, True)
+        regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path)
         If Not regVersion Is Nothing Then
             ' If the value is missing, GetValue returns Nothing and ToString throws. There is
-            ' no Try here, so the exception reaches the caller.
-            GetRegValue = regVersion.GetValue(valueName).ToString
-            regVersion.Close()
+            ' no Catch here, so the exception reaches the caller after the key is closed.
+            Try
+                GetRegValue = regVersion.GetValue(valueName).ToString
+            Finally
+                regVersion.Close()
+            End Try
             Return GetRegValue
         Else
             Return ""
@@ -75,6 +78,7 @@ Public Class functions
                 Return DeleteRegKey
             End If
         Catch ex As Exception
+            If Not regVersion Is Nothing Then regVersion.Close()
             DeleteRegKey = ex.Message
             Return DeleteRegKey
         End Try
@@ -90,6 +94,7 @@ Public Class functions
                 Return DeleteRegValue
             End If
         Catch ex As Exception
+            If Not regVersion Is Nothing Then regVersion.Close()
             DeleteRegValue = ex.Message
             Return DeleteRegValue
         End Try

@@ -35,7 +35,7 @@ Public Class frmMovesettings
     Private Sub btnMove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMove.Click
 
         Try
-            regVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\", True)
+            regVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\garnevo\Webmedia\", True)
             FoundError = False
 
             If Not regVersion Is Nothing Then
@@ -53,9 +53,9 @@ Public Class frmMovesettings
                         Try
                             ' Writing under LocalMachine needs administrator rights; without them
                             ' this throws and counts as a failure.
-                            SetRegVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & subkey, True)
+                            SetRegVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & subkey, True)
                             If SetRegVersion Is Nothing Then
-                                SetRegVersion = Registry.LocalMachine.CreateSubKey("SOFTWARE\\garnevo\\Webmedia\\" & subkey)
+                                SetRegVersion = Registry.LocalMachine.CreateSubKey("SOFTWARE\garnevo\Webmedia\" & subkey)
                             End If
                             If Not SetRegVersion Is Nothing Then
                                 SetRegVersion.SetValue(Settingsname, Value)
@@ -75,7 +75,7 @@ Public Class frmMovesettings
                 ' The per-user settings are deleted only when every value was copied, so a partial
                 ' copy never loses data.
                 If FoundError = False Then
-                    DelRegVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\\garnevo\\", True)
+                    DelRegVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\garnevo\", True)
                     DelRegVersion.DeleteSubKeyTree("Webmedia")
                     MsgBox("Settings succesfully moved.", vbInformation, Application.ProductName)
                 Else

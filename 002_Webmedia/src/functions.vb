@@ -34,11 +34,11 @@ Public Class functions
     Public Function SetRegValue(ByVal Path As String, ByVal Key As String, ByVal Value As String) As String
         Try
             SetRegValue = ""
-            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path, True)
+            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & Path, True)
             If regVersion Is Nothing Then
                 ' This runs only when the key under Path could not be opened, and creates it
                 ' so the value can be written.
-                regVersion = Registry.LocalMachine.CreateSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path)
+                regVersion = Registry.LocalMachine.CreateSubKey("SOFTWARE\garnevo\Webmedia\" & Path)
             End If
             If Not regVersion Is Nothing Then
                 regVersion.SetValue(Key, Value)
@@ -50,7 +50,7 @@ Public Class functions
     End Function
 
     Public Function GetRegValue(ByVal Path As String, ByVal valueName As String) As String
-        regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path)
+        regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & Path)
         If Not regVersion Is Nothing Then
             ' If the value is missing, GetValue returns Nothing and ToString throws. There is
             ' no Catch here, so the exception reaches the caller after the key is closed.
@@ -67,7 +67,7 @@ Public Class functions
 
     Public Function DeleteRegKey(ByVal Path As String, ByVal Key As String) As String
         Try
-            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path, True)
+            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & Path, True)
             ' If the key under Path does not exist, nothing is assigned, so the function
             ' returns Nothing instead of an empty string.
             If Not regVersion Is Nothing Then
@@ -86,7 +86,7 @@ Public Class functions
 
     Public Function DeleteRegValue(ByVal Path As String, ByVal Value As String) As String
         Try
-            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\\garnevo\\Webmedia\\" & Path, True)
+            regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & Path, True)
             If Not regVersion Is Nothing Then
                 regVersion.DeleteValue(Value)
                 regVersion.Close()

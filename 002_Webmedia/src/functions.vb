@@ -55,11 +55,10 @@ Public Class functions
             ' If the value is missing, GetValue returns Nothing and ToString throws. There is
             ' no Catch here, so the exception reaches the caller after the key is closed.
             Try
-                GetRegValue = regVersion.GetValue(valueName).ToString
+                Return regVersion.GetValue(valueName).ToString
             Finally
                 regVersion.Close()
             End Try
-            Return GetRegValue
         Else
             Return ""
         End If
@@ -68,19 +67,17 @@ Public Class functions
     Public Function DeleteRegKey(ByVal Path As String, ByVal Key As String) As String
         Try
             regVersion = Registry.LocalMachine.OpenSubKey("SOFTWARE\garnevo\Webmedia\" & Path, True)
-            ' If the key under Path does not exist, nothing is assigned, so the function
+            ' If the key under Path does not exist, no Return is reached, so the function
             ' returns Nothing instead of an empty string.
             If Not regVersion Is Nothing Then
                 ' This removes Key together with all of its subkeys.
                 regVersion.DeleteSubKeyTree(Key)
                 regVersion.Close()
-                DeleteRegKey = ""
-                Return DeleteRegKey
+                Return ""
             End If
         Catch ex As Exception
             If Not regVersion Is Nothing Then regVersion.Close()
-            DeleteRegKey = ex.Message
-            Return DeleteRegKey
+            Return ex.Message
         End Try
     End Function
 
@@ -90,13 +87,11 @@ Public Class functions
             If Not regVersion Is Nothing Then
                 regVersion.DeleteValue(Value)
                 regVersion.Close()
-                DeleteRegValue = ""
-                Return DeleteRegValue
+                Return ""
             End If
         Catch ex As Exception
             If Not regVersion Is Nothing Then regVersion.Close()
-            DeleteRegValue = ex.Message
-            Return DeleteRegValue
+            Return ex.Message
         End Try
     End Function
 

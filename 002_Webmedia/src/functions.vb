@@ -110,7 +110,7 @@ Public Class functions
                 ' listed.
                 Select Case (GetExtension(fi))
                     Case ".bmp", ".jpg"
-                        GetBackground &= GetFileNames(fi) & ","
+                        GetBackground &= GetFileName(fi) & ","
                     Case Else
                 End Select
             Next
@@ -158,7 +158,7 @@ Public Class functions
     End Function
 
 
-    Private Shared Function GetFileNames(ByVal fsi As FileSystemInfo) As String
+    Private Shared Function GetFileName(ByVal fsi As FileSystemInfo) As String
         Return (fsi.Name)
     End Function
 
